@@ -104,6 +104,10 @@ Public Class frmEmail
         End If
     End Sub
 
+    Private Sub fAttachments_OnSaveAttachment(ByVal oAttachment As DirectMailClient.MailAttachment, ByVal sFileWithPath As String) Handles fAttachments.OnSaveAttachment
+        RaiseEvent OnSaveAttachment(oAttachment, sFileWithPath)
+    End Sub
+
     ''' <summary>
     ''' Leaves exactly one entry for this form, at the end of the list, however often it is shown.
     ''' </summary>
