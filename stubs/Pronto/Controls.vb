@@ -9,6 +9,12 @@ Namespace Controls
 
     Public Class Button
         Inherits System.Windows.Forms.Button
+
+        ''' <summary>Mono draws no text on a button in a font under 8 points, so such a font is raised to 8.</summary>
+        Protected Overrides Sub OnFontChanged(ByVal e As EventArgs)
+            If Font.SizeInPoints < 8 Then Font = New System.Drawing.Font(Font.FontFamily, 8.0!)
+            MyBase.OnFontChanged(e)
+        End Sub
     End Class
 
     Public Class ListBox

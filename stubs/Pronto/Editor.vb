@@ -1,5 +1,5 @@
 ' Stand-in for the notetaker's word processor: open files are kept in memory, and a file is shown
-' in a plain editor window. The file last opened or shown is the foreground file.
+' in a plain editor window, which Escape closes. The file last opened or shown is the foreground file.
 Imports System.Text.RegularExpressions
 
 Namespace Editor
@@ -91,9 +91,11 @@ Namespace Editor
                                                oFile.Text = tbText.Text
                                                oFile.Status += 1
                                            End Sub
+            AddHandler tbText.KeyDown, Sub(sender, e) If e.KeyCode = Keys.Escape Then oWindow.Close()
             AddHandler oWindow.FormClosed, Sub() RaiseEvent EditorClosed(oFile)
             oWindow.Controls.Add(tbText)
             oWindow.Show()
+            tbText.Select(0, 0)
         End Sub
 
     End Class
