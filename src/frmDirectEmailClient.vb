@@ -15,8 +15,8 @@ Public Class frmDirectEmailClient
 
     Private WithEvents oFR As Pronto.FormReader
     Private oEmailClientStrings As New clsEmailClientStrings
-    Private WithEvents fNewEmail As frmNewEmail
-    Private WithEvents fEmail As frmEmail
+    Friend WithEvents fNewEmail As frmNewEmail
+    Friend WithEvents fEmail As frmEmail
     Private oAccounts As Accounts
     Private lstMessageData As List(Of MailMessage)
     Private oNewEmailData As util.OpenEmailInfo
