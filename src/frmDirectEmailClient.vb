@@ -118,7 +118,7 @@ Public Class frmDirectEmailClient
         If oNewEmailData IsNot Nothing AndAlso oFile Is oNewEmailData.Editor_OpenMailParams Then
             fNewEmail.Show(oNewEmailData, True, oAccounts)
         ElseIf fEmail.openEmailData IsNot Nothing AndAlso oFile Is fEmail.openEmailData.Editor_OpenMailParams Then
-            fEmail.ShowMe()
+            fEmail.Show(fEmail.openEmailData, True, oEmailClientStrings)
         End If
     End Sub
 End Class
