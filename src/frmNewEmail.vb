@@ -345,12 +345,14 @@ Public Class frmNewEmail
             ' replies and forwards, the original is marked read and stored.
             Case util.eNewEmailType.Reply
                 oEmailInfo = CreateReplyMessage(oEmailMessage, replyMode)
+                If oEmailInfo Is Nothing Then Return False
                 oEmailInfo.originalEmailMessage = oEmailMessage
                 oEmailMessage.read = True
                 PECDBHandler.Instance.UpdateMessageData(oEmailMessage)
                 oEmailInfo.bReplied = True
             Case util.eNewEmailType.Forward
                 oEmailInfo = CreateForwardMessage(oEmailMessage)
+                If oEmailInfo Is Nothing Then Return False
                 bShowImmediately = True
                 oEmailInfo.originalEmailMessage = oEmailMessage
                 oEmailMessage.read = True
@@ -391,19 +393,19 @@ Public Class frmNewEmail
     Private Function CheckAddressAlreadyExists(ByVal strContactDataEmail As String) As Boolean
 
         If txtTo.Text.Length > 0 Then
-            If txtTo.Text.IndexOf(strContactDataEmail) > -1 Then
+            If Regex.IsMatch(txtTo.Text, "(^|[\s<,;""])" & Regex.Escape(strContactDataEmail) & "($|[\s>,;""])") Then
                 Return True
             End If
         End If
 
         If txtCc.Text.Length > 0 Then
-            If txtCc.Text.IndexOf(strContactDataEmail) > -1 Then
+            If Regex.IsMatch(txtCc.Text, "(^|[\s<,;""])" & Regex.Escape(strContactDataEmail) & "($|[\s>,;""])") Then
                 Return True
             End If
         End If
 
         If txtBCc.Text.Length > 0 Then
-            If txtBCc.Text.IndexOf(strContactDataEmail) > -1 Then
+            If Regex.IsMatch(txtBCc.Text, "(^|[\s<,;""])" & Regex.Escape(strContactDataEmail) & "($|[\s>,;""])") Then
                 Return True
             End If
         End If
@@ -588,7 +590,7 @@ Public Class frmNewEmail
         Dim sMessage As String = ""
         Dim bError As Boolean = False
         With oEmailClientStrings
-            If lstFrom.Items.Count < 1 Then
+            If lstFrom.Items.Count < 1 OrElse Not TypeOf lstFrom.Items(0) Is Account Then
                 sMessage = oEmailClientStrings.msg_NoAccountsDefined
                 bError = True
             ElseIf util.IsValidEmailLine(txtTo.Text) = False Then

@@ -38,6 +38,9 @@ Public Class NewEmailTests
         oOriginal.replyTo = "Tom Berger office"
         fNewEmail.NewEmail(oOriginal, Nothing, oDatabase.oAccounts, util.eNewEmailType.Reply, util.eReply.OnlyTo_ReplyTo)
         Assert.Equal(oOriginal.from, oEmailInfo.openEmailMessage.toField)
+
+        oOriginal.MessageBody = Nothing
+        Assert.False(fNewEmail.NewEmail(oOriginal, Nothing, oDatabase.oAccounts, util.eNewEmailType.Reply))
     End Sub
 
     <Fact>
@@ -65,6 +68,9 @@ Public Class NewEmailTests
         Assert.Equal(EmailClientAppSettings.Instance.RootDirectoryPath & "Temporary\", oMessage.attachmentsList(0).FilePath)
         Assert.Contains("----- Forwarded message -----", fNewEmail.openEmailData.Editor_OpenMailParams.GetText(Pronto.Editor.API.FileFormat.TXT_Unicode))
         Assert.True(Database().Messages(1).read)
+
+        oDatabase.Messages(1).MessageBody = Nothing
+        Assert.False(fNewEmail.NewEmail(oDatabase.Messages(1), Nothing, oDatabase.oAccounts, util.eNewEmailType.Forward))
     End Sub
 
     <Fact>
