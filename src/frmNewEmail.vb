@@ -391,21 +391,23 @@ Public Class frmNewEmail
 
 
     Private Function CheckAddressAlreadyExists(ByVal strContactDataEmail As String) As Boolean
+        ' The address counts only as a whole, not inside a longer address.
+        Dim sAddressPattern As String = "(^|[\s<,;""])" & Regex.Escape(strContactDataEmail) & "($|[\s>,;""])"
 
         If txtTo.Text.Length > 0 Then
-            If Regex.IsMatch(txtTo.Text, "(^|[\s<,;""])" & Regex.Escape(strContactDataEmail) & "($|[\s>,;""])") Then
+            If Regex.IsMatch(txtTo.Text, sAddressPattern) Then
                 Return True
             End If
         End If
 
         If txtCc.Text.Length > 0 Then
-            If Regex.IsMatch(txtCc.Text, "(^|[\s<,;""])" & Regex.Escape(strContactDataEmail) & "($|[\s>,;""])") Then
+            If Regex.IsMatch(txtCc.Text, sAddressPattern) Then
                 Return True
             End If
         End If
 
         If txtBCc.Text.Length > 0 Then
-            If Regex.IsMatch(txtBCc.Text, "(^|[\s<,;""])" & Regex.Escape(strContactDataEmail) & "($|[\s>,;""])") Then
+            If Regex.IsMatch(txtBCc.Text, sAddressPattern) Then
                 Return True
             End If
         End If

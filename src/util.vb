@@ -45,7 +45,7 @@ Public Class util
         Dim lstAddresses As List(Of clsEmailAddress) = DecodingAndEncodingHelper.SplitEmailLine(sLine)
         If lstAddresses Is Nothing OrElse lstAddresses.Count = 0 Then Return False
         For Each oAddress As clsEmailAddress In lstAddresses
-            If Not System.Text.RegularExpressions.Regex.IsMatch(oAddress.EmailAddress, "^[^@\s]+@[^@\s]+$") Then Return False
+            If Not Regex.IsMatch(oAddress.EmailAddress, "^[^@\s]+@[^@\s]+$") Then Return False
         Next
         Return True
     End Function
