@@ -418,10 +418,10 @@ Public Class frmNewEmail
 
 
     Private Sub OnContactData(ByVal strContactDataPara As String, ByVal strShow As String, ByVal ConnectionDataTyp As Integer, ByRef intProcessState As Integer)
-        Dim bEmfpAddressDataUsed As Boolean
+        Dim bContactDataUsed As Boolean
 
         Try
-            bEmfpAddressDataUsed = True
+            bContactDataUsed = True
 
             ' An empty or already present address still counts as used. The form is shown and the
             ' state is 1, but nothing is added.
@@ -450,10 +450,10 @@ Public Class frmNewEmail
                 txtBCc.Text &= " <" & strContactDataPara & ">"
                 txtBCc_LostFocus(Nothing, Nothing)
             Else
-                bEmfpAddressDataUsed = False
+                bContactDataUsed = False
             End If
 
-            If bEmfpAddressDataUsed Then
+            If bContactDataUsed Then
                 ShowMe()
                 intProcessState = 1
             Else
