@@ -173,14 +173,14 @@ Public Class frmNewEmail
                 ' The reply To line starts with the original sender. The other recipients are
                 ' appended with the current account removed. The ", " separator is added only when
                 ' both parts are non-empty, but the leading space is always appended.
-                sAddressToAdd = ExtractCurrentAccountAddressFromTheEmailLine(oEmailMessage.toField, oEmailMessage.sCurrentAccountMailAddress)
+                sAddressToAdd = RemoveCurrentAccountAddressFromTheEmailLine(oEmailMessage.toField, oEmailMessage.sCurrentAccountMailAddress)
                 If Not String.IsNullOrEmpty(oReplyEmail.toField) AndAlso Not String.IsNullOrEmpty(sAddressToAdd) Then
                     oReplyEmail.toField &= ", "
                 End If
                 oReplyEmail.toField &= " " & sAddressToAdd
-                sAddressToAdd = ExtractCurrentAccountAddressFromTheEmailLine(oEmailMessage.cc, oEmailMessage.sCurrentAccountMailAddress)
+                sAddressToAdd = RemoveCurrentAccountAddressFromTheEmailLine(oEmailMessage.cc, oEmailMessage.sCurrentAccountMailAddress)
                 oReplyEmail.cc = sAddressToAdd
-                sAddressToAdd = ExtractCurrentAccountAddressFromTheEmailLine(oEmailMessage.bcc, oEmailMessage.sCurrentAccountMailAddress)
+                sAddressToAdd = RemoveCurrentAccountAddressFromTheEmailLine(oEmailMessage.bcc, oEmailMessage.sCurrentAccountMailAddress)
                 oReplyEmail.bcc = sAddressToAdd
         End Select
 
@@ -273,7 +273,7 @@ Public Class frmNewEmail
 
     End Function
 
-    Private Function ExtractCurrentAccountAddressFromTheEmailLine(ByVal sEmailLine As String, ByVal sCurrentAccountEmailAddress As String) As String
+    Private Function RemoveCurrentAccountAddressFromTheEmailLine(ByVal sEmailLine As String, ByVal sCurrentAccountEmailAddress As String) As String
 
         If String.IsNullOrEmpty(sEmailLine) Then
             Return ""
