@@ -92,7 +92,6 @@ Public Class frmNewEmail
         End If
         Dim sFileName As String = util.GenerateFileName(sCurrentFileTitle)
         Try
-            Dim oFileParams As API.FileParameters
             Dim sShortBody As String
             ' Only the first 32000 characters of the body go to the editor. Longer originals lose
             ' their tail in the quoted reply or forward text.
@@ -102,9 +101,7 @@ Public Class frmNewEmail
                 sShortBody = oEmailMessage.MessageBody
 
             End If
-            oFileParams = API.NewFile(sFileName, eFormat, sShortBody, True, True)
-
-            Return oFileParams
+            Return API.NewFile(sFileName, eFormat, sShortBody, True, True)
         Catch ex As Exception
             ' Any editor failure yields Nothing; the reply and forward builders then return
             ' Nothing as well.
@@ -178,10 +175,8 @@ Public Class frmNewEmail
                     oReplyEmail.toField &= ", "
                 End If
                 oReplyEmail.toField &= " " & sAddressToAdd
-                sAddressToAdd = RemoveCurrentAccountAddressFromTheEmailLine(oEmailMessage.cc, oEmailMessage.sCurrentAccountMailAddress)
-                oReplyEmail.cc = sAddressToAdd
-                sAddressToAdd = RemoveCurrentAccountAddressFromTheEmailLine(oEmailMessage.bcc, oEmailMessage.sCurrentAccountMailAddress)
-                oReplyEmail.bcc = sAddressToAdd
+                oReplyEmail.cc = RemoveCurrentAccountAddressFromTheEmailLine(oEmailMessage.cc, oEmailMessage.sCurrentAccountMailAddress)
+                oReplyEmail.bcc = RemoveCurrentAccountAddressFromTheEmailLine(oEmailMessage.bcc, oEmailMessage.sCurrentAccountMailAddress)
         End Select
 
         Dim oFileParams As Editor.API.FileParameters
@@ -377,8 +372,7 @@ Public Class frmNewEmail
     Private Function ReturnFullNameFromContactInfo(ByVal strShow As String) As String
         Dim strSingleInfos() As String
 
-        Dim strShowTest As String = strShow
-        strSingleInfos = strShowTest.Split(";"c)
+        strSingleInfos = strShow.Split(";"c)
         ' Only the first two ";"-separated parts are joined, e.g. "Lee;Ann;Dr" gives "Lee Ann".
         ' Text without ";" is returned unchanged.
         If strSingleInfos.Length > 1 Then
