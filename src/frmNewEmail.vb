@@ -788,7 +788,7 @@ Public Class frmNewEmail
 
 #End Region
 
-#Region "SCR_13669"
+#Region "Show/Hide"
 
     ''' <summary>
     ''' The shared list holds this form's name at most once, appended last on show and removed on
